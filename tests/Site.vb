@@ -16,13 +16,13 @@ Public Class Site
         _server = Process.Start(New ProcessStartInfo("bash", {Path.Combine(Root, "start.sh"), port.ToString()}) With {.RedirectStandardOutput = True})
         Address = _server.StandardOutput.ReadLine()
         Using client As New HttpClient()
+            ' nginx answers 502 until the FastCGI server listens.
             For attempt As Integer = 1 To 120
                 Try
-                    client.GetAsync(Address).Result.Dispose()
-                    Exit For
+                    If client.GetAsync(Address).Result.StatusCode <> HttpStatusCode.BadGateway Then Exit For
                 Catch ex As AggregateException
-                    Threading.Thread.Sleep(500)
                 End Try
+                Threading.Thread.Sleep(500)
             Next
         End Using
         Dim p As String = Prefix
