@@ -86,6 +86,9 @@ Partial Class EMR_BilledMedicine
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + _
                              " , Exception: " + ex.Message + " Exception Path : " + Web.HttpContext.Current.Request.RawUrl, ex)
+            RunScript("ShowError('Warning','Billed medicines could not be loaded');", True)
+            Rptrpatientlist.DataSource = Nothing
+            Rptrpatientlist.DataBind()
         End Try
     End Sub
     Private Sub RunScript(ByVal Script As String, Optional ByVal addScriptTag As Boolean = False)
@@ -135,13 +138,13 @@ Partial Class EMR_BilledMedicine
                     strPatdetls += "<tbody><tr>"
                     strPatdetls += "<td width='10%' bgcolor='#F5F5F5'>Patient Name</td>"
                     If Not IsDBNull(PatientInfo.Rows(0).Item("PTC_PTNAME")) Then
-                        strPatdetls += "<td width='37%'><strong>" & PatientInfo.Rows(0).Item("PTC_PTNAME").ToString.ToUpper & "</strong></td>"
+                        strPatdetls += "<td width='37%'><strong>" & HttpUtility.HtmlEncode(PatientInfo.Rows(0).Item("PTC_PTNAME").ToString.ToUpper) & "</strong></td>"
                     Else
                         strPatdetls += "<td width='37%'><strong></strong></td>"
                     End If
                     strPatdetls += "<td  width='10%' bgcolor='#F5F5F5'>Gender / Age</td>"
                     If Not IsDBNull(PatientInfo.Rows(0).Item("PTC_SEX")) And (Not IsDBNull(PatientInfo.Rows(0).Item("PtAge"))) Then
-                        strPatdetls = strPatdetls + "<td><strong>" + _genFun.GetGender(CStr(PatientInfo.Rows(0).Item("PTC_SEX"))) + " / " + PatientInfo.Rows(0).Item("PtAge").ToString + " </strong></td>"
+                        strPatdetls = strPatdetls + "<td><strong>" + HttpUtility.HtmlEncode(_genFun.GetGender(CStr(PatientInfo.Rows(0).Item("PTC_SEX")))) + " / " + PatientInfo.Rows(0).Item("PtAge").ToString + " </strong></td>"
                     Else
                         strPatdetls = strPatdetls + "<td><strong></strong></td>"
                     End If
@@ -149,13 +152,13 @@ Partial Class EMR_BilledMedicine
                     strPatdetls = strPatdetls + "<tr>"
                     strPatdetls = strPatdetls + "<td bgcolor='#F5F5F5' class='style1'>Phone No</td>"
                     If Not IsDBNull(PatientInfo.Rows(0).Item("PTC_LOPHONE")) Then
-                        strPatdetls = strPatdetls + " <td><strong>" & PatientInfo.Rows(0).Item("PTC_LOPHONE") & "</strong></td>"
+                        strPatdetls = strPatdetls + " <td><strong>" & HttpUtility.HtmlEncode(PatientInfo.Rows(0).Item("PTC_LOPHONE")) & "</strong></td>"
                     Else
                         strPatdetls = strPatdetls + " <td><strong></strong></td>"
                     End If
                     strPatdetls = strPatdetls + "<td bgcolor='#F5F5F5' class='style1'>Address</td>"
                     If Not IsDBNull(PatientInfo.Rows(0).Item("PTC_LOADD1")) Then
-                        strPatdetls = strPatdetls + " <td colspan='3'><strong>" & PatientInfo.Rows(0).Item("PTC_LOADD1") & "</strong></td>"
+                        strPatdetls = strPatdetls + " <td colspan='3'><strong>" & HttpUtility.HtmlEncode(PatientInfo.Rows(0).Item("PTC_LOADD1")) & "</strong></td>"
                     Else
                         strPatdetls = strPatdetls + " <td><strong></strong></td>"
                     End If

@@ -31,6 +31,7 @@ Public Class BilledMedicineTests
         page.Post("btnShow", "txtPatientNo", _site.Prefix.ToLower() & "a", "txtReqFrom", "05/03/2026", "txtReqTo", "09/03/2026")
         Assert.Equal(_site.Prefix & "A", page.Values()("txtPatientNo"))
         Assert.Contains("<strong>ASHA RAO</strong></td><td  width='10%' bgcolor='#F5F5F5'>Gender / Age</td><td><strong>Female / 29 </strong>", page.Html)
+        Assert.Contains("<td colspan='3'><strong>12 Lake Road &lt;Gate 2&gt;</strong>", page.Html)
         Assert.Contains("$('#divPatDetails').show();", page.Html)
         Assert.Matches("<div id=""divMedicineList"" class=""divList"">\s*<table[^>]*>\s*<thead>\s*<tr class=""RwHead"">(\s*<th[^>]*>[^<]*</th>){8}\s*</tr>\s*</thead>\s*<tbody>\s*<tr class=""RwData"">", page.Html)
         Assert.Equal({"09/03/2026 Dr.Iyer", "1 IP Tablet Amoxicillin 21",

@@ -26,7 +26,7 @@ Public Class Site
             Next
         End Using
         Dim p As String = Prefix
-        Execute("INSERT INTO PATIENT VALUES (@p0, 'Asha Rao', 'F', @p1, '555-0101', '12 Lake Road'), (@p2, 'Ravi Nair', 'M', '1970-01-01', NULL, NULL), (@p3, 'Lata Das', 'F', '1990-01-01', NULL, NULL)",
+        Execute("INSERT INTO PATIENT VALUES (@p0, 'Asha Rao', 'F', @p1, '555-0101', '12 Lake Road <Gate 2>'), (@p2, 'Ravi Nair', 'M', '1970-01-01', NULL, NULL), (@p3, 'Lata Das', 'F', '1990-01-01', NULL, NULL)",
                 p & "A", Date.Today.AddYears(-30).AddDays(1).ToString("yyyy-MM-dd"), p & "B", p & "C")
         Execute("INSERT INTO DOCTOR VALUES (@p0, 'Mehta'), (@p1, 'Iyer')", p & "D1", p & "D2")
         Execute("INSERT INTO CATEGORY VALUES (@p0, 'Tablet'), (@p1, 'Syrup')", p & "C1", p & "C2")

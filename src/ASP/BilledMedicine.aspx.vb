@@ -349,7 +349,7 @@ Namespace ASP
             button.Text = "Clear"
             CType(button, IAttributeAccessor).SetAttribute("Style", "margin-top: 0px; margin-left: 45px; width: 90px; margin-bottom: 2px;")
             button.UseSubmitBehavior = False
-            button.AccessKey = "r"
+            button.AccessKey = "c"
             Return button
         End Function
 
