@@ -12,14 +12,12 @@ Partial Class EMR_BilledMedicine
     Dim _genFun As New GenFunction
 
     Private Sub Load_BilledMedicines()
-        Dim objPT As New Cylaza.Mediware.CAS.Domain.IPPrescriptionBLL
-        Dim dtPatientDetls As DataTable = New DataTable
+        Dim objPrescriptionBLL As New Cylaza.Mediware.CAS.Domain.IPPrescriptionBLL
+        Dim dtBilledMedicines As DataTable = New DataTable
         Try
-            Dim D2 As Date
-            Dim Dold As Date = New Date()
-            Dold = Nothing
+            Dim oldDate As Date
             Dim oldMO As String = ""
-            Dim [cdate] As Date
+            Dim curDate As Date
 
             Dim ReqFromDate As Date
             Dim ReqToDate As Date
@@ -27,7 +25,7 @@ Partial Class EMR_BilledMedicine
             If chkDatewise.Checked Then
                 _genFun.ConvertToDate(txtReqFrom.Value, ReqFromDate, "dd/MM/yyyy")
                 _genFun.ConvertToDate(txtReqTo.Value, ReqToDate, "dd/MM/yyyy")
-                If CDate(ReqToDate) < CDate(ReqFromDate) Then
+                If ReqToDate < ReqFromDate Then
                     RunScript("ShowError('Warning','To date must be greater than from date')")
                     RunScript("scrolltbl();", True)
                     Exit Sub
@@ -40,42 +38,39 @@ Partial Class EMR_BilledMedicine
                 Exit Sub
             End If
 
-            dtPatientDetls = objPT.GetBilledMedicines(ReqFromDate, ReqToDate, txtPatientNo.Value, rbtnIPOP.SelectedValue)
+            dtBilledMedicines = objPrescriptionBLL.GetBilledMedicines(ReqFromDate, ReqToDate, txtPatientNo.Value, rbtnIPOP.SelectedValue)
 
-            If dtPatientDetls IsNot Nothing AndAlso dtPatientDetls.Rows.Count > 0 Then
-                Dim dtOP As DataTable = dtPatientDetls.Copy
+            If dtBilledMedicines IsNot Nothing AndAlso dtBilledMedicines.Rows.Count > 0 Then
+                Dim dtGrouped As DataTable = dtBilledMedicines.Copy
 
-                Dim sno As Integer = 0
-                For Each drOP As DataRow In dtPatientDetls.Rows
-                    Dim myDate As String = CDate(drOP("BMD_DATE")).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
-                    Dim curMO As String = CStr(drOP("DO_CODE"))
-                    _genFun.ConvertToDate(myDate, [cdate], "dd/MM/yyyy")
+                For Each drMedicine As DataRow In dtBilledMedicines.Rows
+                    Dim myDate As String = CDate(drMedicine("BMD_DATE")).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+                    Dim curMO As String = CStr(drMedicine("DO_CODE"))
+                    _genFun.ConvertToDate(myDate, curDate, "dd/MM/yyyy")
 
 
-                    If DateTime.Compare(Dold, [cdate]) = 0 And oldMO = curMO Then
+                    If DateTime.Compare(oldDate, curDate) = 0 And oldMO = curMO Then
 
                     Else
                         Dim Row As DataRow
-                        Row = dtOP.NewRow()
+                        Row = dtGrouped.NewRow()
                         Row("slno") = 0
-                        Row("BMD_DATE") = drOP("BMD_DATE")
+                        Row("BMD_DATE") = drMedicine("BMD_DATE")
                         Row("BMC_SLNO") = "NEW"
-                        Row("DO_CODE") = drOP("DO_CODE")
+                        Row("DO_CODE") = drMedicine("DO_CODE")
                         Row("BMC_IPOP") = ""
-                        Row("DOC_NAME") = drOP("DOC_NAME")
+                        Row("DOC_NAME") = drMedicine("DOC_NAME")
                         Row("ITC_DESC") = ""
                         Row("CMC_DESC") = ""
                         Row("BDN_QTY") = 99999
-                        dtOP.Rows.Add(Row)
+                        dtGrouped.Rows.Add(Row)
 
                     End If
-                    D2 = [cdate]
-                    Dold = D2
+                    oldDate = curDate
                     oldMO = curMO
-                    sno += 1
                 Next
 
-                Rptrpatientlist.DataSource = dtOP.Select("", "BMD_DATE desc,BDN_QTY desc")
+                Rptrpatientlist.DataSource = dtGrouped.Select("", "BMD_DATE desc,BDN_QTY desc")
                 Rptrpatientlist.DataBind()
             Else
                 RunScript("ShowError('Warning','Bills not found');", True)
@@ -99,15 +94,14 @@ Partial Class EMR_BilledMedicine
     End Sub
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not IsPostBack Then
-            Dim oGF As New GenFunction
-            oGF.CheckSession()
+            _genFun.CheckSession()
             chkDatewise.Checked = True
             txtReqFrom.Value = DateTime.Now.AddDays(-10).ToString("dd/MM/yyyy")
             txtReqTo.Value = DateTime.Now.ToString("dd/MM/yyyy")
             If Request.Item("PtNo") <> "" Then
                 lblCapPatient.Visible = True
                 txtPatientNo.Visible = True
-                txtPatientNo.Value = Request.Item("PtNo").ToString
+                txtPatientNo.Value = Request.Item("PtNo")
                 LoadPatientDetails()
                 RunScript("$('#btnClear').hide();", True)
             End If
@@ -128,10 +122,10 @@ Partial Class EMR_BilledMedicine
         Dim strPatdetls As String = ""
         Try
             If txtPatientNo.Value.Trim.Length > 0 Then
-                Dim objPatDAL As New Cylaza.Mediware.CAS.Domain.PatientBLL
-                txtPatientNo.Value = objPatDAL.PatientNumberConvert(txtPatientNo.Value.Trim)
+                Dim objPatientBLL As New Cylaza.Mediware.CAS.Domain.PatientBLL
+                txtPatientNo.Value = objPatientBLL.PatientNumberConvert(txtPatientNo.Value.Trim)
                 RunScript("$('#txtPatientID').val('" + HttpUtility.JavaScriptStringEncode(txtPatientNo.Value) + "');", False)
-                PatientInfo = objPatDAL.GetPatientById(txtPatientNo.Value)
+                PatientInfo = objPatientBLL.GetPatientById(txtPatientNo.Value)
                 If PatientInfo.Rows.Count > 0 Then
                     strPatdetls = ""
                     strPatdetls += "<table width='100%' id='TblDisPatInfo' class='CommonTable  TableData ' style='padding: 1px;margin-top:0px;'>"
@@ -165,7 +159,7 @@ Partial Class EMR_BilledMedicine
                     strPatdetls = strPatdetls + ("</tr>")
                     strPatdetls = strPatdetls + "</tbody>"
                     strPatdetls = strPatdetls + "</table>"
-                    divPatDetails.InnerHtml = strPatdetls.ToString
+                    divPatDetails.InnerHtml = strPatdetls
                     RunScript("$('#divPatDetails').show();", True)
                 Else
                     RunScript("ShowError('Warning','Patient not found');", True)
