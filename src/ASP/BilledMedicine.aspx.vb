@@ -375,16 +375,16 @@ Namespace ASP
         End Sub
 
         <DebuggerNonUserCode()> _
-        Private Function __BuildControl__control13() As HtmlInputHidden
+        Private Function __BuildControlhidBillDate() As HtmlInputHidden
             Dim hidden As New HtmlInputHidden()
             hidden.TemplateControl = Me
             CType(hidden, IAttributeAccessor).SetAttribute("type", "hidden")
             hidden.ID = "hidBillDate"
-            AddHandler hidden.DataBinding, AddressOf Me.__DataBinding__control13
+            AddHandler hidden.DataBinding, AddressOf Me.__DataBindinghidBillDate
             Return hidden
         End Function
 
-        Public Sub __DataBinding__control13(ByVal sender As Object, ByVal e As EventArgs)
+        Public Sub __DataBindinghidBillDate(ByVal sender As Object, ByVal e As EventArgs)
             Dim Container As RepeaterItem
             Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
             ' BindingContainer must be a RepeaterItem. The cast throws if this control is moved
@@ -415,7 +415,7 @@ Namespace ASP
         End Sub
 
         <DebuggerNonUserCode()> _
-        Private Function __BuildControl__control14() As HtmlGenericControl
+        Private Function __BuildControllblBillDate() As HtmlGenericControl
             Dim label As New HtmlGenericControl("label")
             label.TemplateControl = Me
             label.ID = "lblBillDate"
@@ -423,11 +423,11 @@ Namespace ASP
             Dim dateLiteral As DataBoundLiteralControl = Me.__BuildControl__control15()
             Dim parser As IParserAccessor = label
             parser.AddParsedSubObject(dateLiteral)
-            AddHandler label.DataBinding, AddressOf Me.__DataBinding__control14
+            AddHandler label.DataBinding, AddressOf Me.__DataBindinglblBillDate
             Return label
         End Function
 
-        Public Sub __DataBinding__control14(ByVal sender As Object, ByVal e As EventArgs)
+        Public Sub __DataBindinglblBillDate(ByVal sender As Object, ByVal e As EventArgs)
             Dim Container As RepeaterItem
             Dim target As HtmlGenericControl = CType(sender, HtmlGenericControl)
             Container = CType(target.BindingContainer, RepeaterItem)
@@ -438,16 +438,16 @@ Namespace ASP
         End Sub
 
         <DebuggerNonUserCode()> _
-        Private Function __BuildControl__control16() As HtmlInputHidden
+        Private Function __BuildControlhidDoCode() As HtmlInputHidden
             Dim hidden As New HtmlInputHidden()
             hidden.TemplateControl = Me
             CType(hidden, IAttributeAccessor).SetAttribute("type", "hidden")
             hidden.ID = "hidDoCode"
-            AddHandler hidden.DataBinding, AddressOf Me.__DataBinding__control16
+            AddHandler hidden.DataBinding, AddressOf Me.__DataBindinghidDoCode
             Return hidden
         End Function
 
-        Public Sub __DataBinding__control16(ByVal sender As Object, ByVal e As EventArgs)
+        Public Sub __DataBindinghidDoCode(ByVal sender As Object, ByVal e As EventArgs)
             Dim Container As RepeaterItem
             Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
             Container = CType(target.BindingContainer, RepeaterItem)
@@ -457,16 +457,16 @@ Namespace ASP
         End Sub
 
         <DebuggerNonUserCode()> _
-        Private Function __BuildControl__control17() As HtmlInputHidden
+        Private Function __BuildControlhidDocName() As HtmlInputHidden
             Dim hidden As New HtmlInputHidden()
             hidden.TemplateControl = Me
             CType(hidden, IAttributeAccessor).SetAttribute("type", "hidden")
             hidden.ID = "hidDocName"
-            AddHandler hidden.DataBinding, AddressOf Me.__DataBinding__control17
+            AddHandler hidden.DataBinding, AddressOf Me.__DataBindinghidDocName
             Return hidden
         End Function
 
-        Public Sub __DataBinding__control17(ByVal sender As Object, ByVal e As EventArgs)
+        Public Sub __DataBindinghidDocName(ByVal sender As Object, ByVal e As EventArgs)
             Dim Container As RepeaterItem
             Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
             Container = CType(target.BindingContainer, RepeaterItem)
@@ -491,7 +491,7 @@ Namespace ASP
         End Sub
 
         <DebuggerNonUserCode()> _
-        Private Function __BuildControl__control18() As HtmlGenericControl
+        Private Function __BuildControllblDocName() As HtmlGenericControl
             Dim label As New HtmlGenericControl("label")
             label.TemplateControl = Me
             label.ID = "lblDocName"
@@ -499,11 +499,11 @@ Namespace ASP
             Dim nameLiteral As DataBoundLiteralControl = Me.__BuildControl__control19()
             Dim parser As IParserAccessor = label
             parser.AddParsedSubObject(nameLiteral)
-            AddHandler label.DataBinding, AddressOf Me.__DataBinding__control18
+            AddHandler label.DataBinding, AddressOf Me.__DataBindinglblDocName
             Return label
         End Function
 
-        Public Sub __DataBinding__control18(ByVal sender As Object, ByVal e As EventArgs)
+        Public Sub __DataBindinglblDocName(ByVal sender As Object, ByVal e As EventArgs)
             Dim Container As RepeaterItem
             Dim target As HtmlGenericControl = CType(sender, HtmlGenericControl)
             Container = CType(target.BindingContainer, RepeaterItem)
@@ -622,19 +622,19 @@ Namespace ASP
             ' category, item and quantity cells, eight in all. Header markup must keep the same
             ' column count.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    <tr class=""RwData"">" & vbCrLf & "                                    <td></td>" & vbCrLf & "                                        <td>" & vbCrLf & "                                            "))
-            hidBillDate = Me.__BuildControl__control13()
+            hidBillDate = Me.__BuildControlhidBillDate()
             parser.AddParsedSubObject(hidBillDate)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                            "))
-            lblBillDate = Me.__BuildControl__control14()
+            lblBillDate = Me.__BuildControllblBillDate()
             parser.AddParsedSubObject(lblBillDate)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        </td>" & vbCrLf & "                                        <td>" & vbCrLf & "                                            "))
-            hidDoCode = Me.__BuildControl__control16()
+            hidDoCode = Me.__BuildControlhidDoCode()
             parser.AddParsedSubObject(hidDoCode)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                             "))
-            hidDocName = Me.__BuildControl__control17()
+            hidDocName = Me.__BuildControlhidDocName()
             parser.AddParsedSubObject(hidDocName)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                            "))
-            lblDocName = Me.__BuildControl__control18()
+            lblDocName = Me.__BuildControllblDocName()
             parser.AddParsedSubObject(lblDocName)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        </td>" & vbCrLf & "                                        <td>" & vbCrLf & "                                        "))
             lblSerial = Me.__BuildControl__control20()
