@@ -105,18 +105,18 @@ Namespace ASP
             parameterContainer.Controls(2).RenderControl(__w)
             ' Resource chunks are cut by offset and length, and each one starts where the previous
             ' ended: 0+1845=1845, 1845+1695=3540, 3540+5974=9514. Changing any length shifts every
-            ' later offset, including those at 324, 615, 627, 648, 651 and 696.
+            ' later offset, including those of the list's header and of the panel and form markup.
             Me.WriteUTF8ResourceString(__w, 0, 1845, True)
             ' PtNo is read from the request and written into a script block.
             ' JavaScriptStringEncode escapes quotes, backslashes and control characters, so the
             ' value cannot close the script string literal it sits in. Because request validation
-            ' is switched on at 724, a PtNo containing markup-like text throws here instead of
+            ' is switched on in FrameworkInitialize, a PtNo containing markup-like text throws here instead of
             ' rendering.
             __w.Write(HttpUtility.JavaScriptStringEncode(Request("PtNo")))
             Me.WriteUTF8ResourceString(__w, 1845, 1695, True)
             __w.Write(HttpUtility.JavaScriptStringEncode(Request("PtNo")))
             ' 3540+5974=9514 closes the head's resource text. That is also where the next resource
-            ' read starts, at 324.
+            ' read starts, in the list's header template.
             Me.WriteUTF8ResourceString(__w, 3540, 5974, True)
         End Sub
 
@@ -125,8 +125,8 @@ Namespace ASP
             Dim manager As New ScriptManager()
             Me.ScriptManager1 = manager
             manager.ID = "ScriptManager1"
-            ' Partial rendering lets UpdatePanel2 refresh by itself. With it off, the trigger at
-            ' 660 falls back to full postbacks.
+            ' Partial rendering lets UpdatePanel2 refresh by itself. With it off, the Show trigger
+            ' falls back to full postbacks.
             manager.EnablePartialRendering = True
             Return manager
         End Function
@@ -312,7 +312,7 @@ Namespace ASP
             input.Name = "txtReqTo"
             CType(input, IAttributeAccessor).SetAttribute("type", "text")
             input.ID = "txtReqTo"
-            ' This matches txtReqFrom at 246, so both bounds take one dd/mm/yyyy date.
+            ' This matches txtReqFrom's MaxLength, so both bounds take one dd/mm/yyyy date.
             input.MaxLength = 10
             CType(input, IAttributeAccessor).SetAttribute("placeholder", "dd/mm/yyyy")
             CType(input, IAttributeAccessor).SetAttribute("style", "margin-top: 3px; width: 70px;")
@@ -370,7 +370,7 @@ Namespace ASP
         <DebuggerNonUserCode()> _
         Private Sub __BuildControl__control11(ByVal __ctrl As Control)
             Dim parser As IParserAccessor = __ctrl
-            ' This continues the resource chain: 9514+2041=11555, the offset used next at 615.
+            ' This continues the resource chain: 9514+2041=11555, the offset used next by the panel markup.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(9514, 2041, True))
         End Sub
 
@@ -391,7 +391,7 @@ Namespace ASP
             ' out of the item template.
             Container = CType(target.BindingContainer, RepeaterItem)
             ' The hidden field keeps the raw BMD_DATE in the server's current culture, not the
-            ' dd/MM/yyyy text shown at 356. Code that reads it back must parse it in that culture.
+            ' dd/MM/yyyy text shown in lblBillDate. Code that reads it back must parse it in that culture.
             ' A database null yields an empty string.
             target.Value = Convert.ToString(Container.DataItem("BMD_DATE"), CultureInfo.CurrentCulture)
         End Sub
@@ -432,7 +432,7 @@ Namespace ASP
             Dim target As HtmlGenericControl = CType(sender, HtmlGenericControl)
             Container = CType(target.BindingContainer, RepeaterItem)
             ' A row whose BMC_SLNO is "NEW" shows the bill date and doctor. Every other row hides
-            ' them and shows the serial number and quantity instead (see 478 and 532). The four
+            ' them and shows the serial number and quantity instead (see the serial and quantity labels). The four
             ' checks must stay complementary, or a row shows both sets or neither.
             target.Visible = CBool(IIf(Container.DataItem("BMC_SLNO") = "NEW", True, False))
         End Sub
@@ -513,7 +513,7 @@ Namespace ASP
         <DebuggerNonUserCode()> _
         Private Function __BuildControl__control21() As DataBoundLiteralControl
             Dim literal As New DataBoundLiteralControl(1, 1)
-            ' Two spaces come before the bound slno. They render only when the label at 478 is
+            ' Two spaces come before the bound slno. They render only when the serial label is
             ' visible.
             literal.SetStaticString(0, "  ")
             AddHandler literal.DataBinding, AddressOf Me.__DataBind__control21
@@ -542,7 +542,7 @@ Namespace ASP
             Dim Container As RepeaterItem
             Dim target As HtmlGenericControl = CType(sender, HtmlGenericControl)
             Container = CType(target.BindingContainer, RepeaterItem)
-            ' This is the inverse of 376 and 445. Non-"NEW" rows show the serial number.
+            ' This is the inverse of lblBillDate and lblDocName. Non-"NEW" rows show the serial number.
             target.Visible = CBool(IIf(Container.DataItem("BMC_SLNO") = "NEW", False, True))
         End Sub
 
@@ -567,7 +567,7 @@ Namespace ASP
             Dim target As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             Container = CType(target.BindingContainer, RepeaterItem)
             ' Bound index 0 goes between static strings 0 and 1. The indexes must stay in step
-            ' with 483.
+            ' with the static strings.
             target.SetDataBoundString(0, Convert.ToString(Container.DataItem("BMC_IPOP"), CultureInfo.CurrentCulture))
             target.SetDataBoundString(1, Convert.ToString(Container.DataItem("CMC_DESC"), CultureInfo.CurrentCulture))
             target.SetDataBoundString(2, Convert.ToString(Container.DataItem("ITC_DESC"), CultureInfo.CurrentCulture))
@@ -604,7 +604,7 @@ Namespace ASP
             Dim Container As RepeaterItem
             Dim target As Label = CType(sender, Label)
             Container = CType(target.BindingContainer, RepeaterItem)
-            ' The quantity follows the same rule as the serial number at 478. It is hidden on
+            ' The quantity follows the same rule as the serial number. It is hidden on
             ' "NEW" rows.
             target.Visible = CBool(IIf(Container.DataItem("BMC_SLNO") = "NEW", False, True))
         End Sub
@@ -697,7 +697,7 @@ Namespace ASP
             Dim toInput As HtmlInputText
             Dim showButton As Button
             Dim parser As IParserAccessor = __ctrl
-            ' 11555+368=11923, the start of the chunk at 627. The chain continues as
+            ' 11555+368=11923, the start of the chunk after chkDatewise. The chain continues as
             ' 11923+256=12179, 12179+261=12440 and 12440+341=12781.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(11555, 368, True))
             capPatientCell = Me.__BuildControltdCapPatientNo()
@@ -746,7 +746,7 @@ Namespace ASP
         <DebuggerNonUserCode()> _
         Private Function __BuildControl__control27() As AsyncPostBackTrigger
             Dim trigger As New AsyncPostBackTrigger()
-            ' This must match the ID set at 284. Renaming btnShow without updating this makes the
+            ' This must match the ID set in __BuildControlbtnShow. Renaming btnShow without updating this makes the
             ' UpdatePanel fail when it resolves its triggers.
             trigger.ControlID = "btnShow"
             trigger.EventName = "Click"
